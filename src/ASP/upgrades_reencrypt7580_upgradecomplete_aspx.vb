@@ -5,6 +5,7 @@ Namespace ASP
     ''' </summary>
     Public Class upgrades_reencrypt7580_upgradecomplete_aspx
         Inherits Global.upgrades_reencrypt7580_upgradecomplete
+        Implements Global.System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
 
