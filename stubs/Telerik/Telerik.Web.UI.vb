@@ -37,6 +37,12 @@ Namespace Telerik.Web.UI
         Public Property DestroyOnClose As Boolean
         Public Property KeepInScreenBounds As Boolean
         Public Property OnClientDragStart As String
+
+        ' The windows it manages are opened on the client, so its own element stays hidden.
+        Protected Overrides Sub AddAttributesToRender(writer As System.Web.UI.HtmlTextWriter)
+            MyBase.AddAttributesToRender(writer)
+            writer.AddStyleAttribute(System.Web.UI.HtmlTextWriterStyle.Display, "none")
+        End Sub
     End Class
 
 End Namespace
