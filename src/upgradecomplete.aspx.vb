@@ -30,8 +30,6 @@ Public Class upgrades_reencrypt7580_upgradecomplete
 
             Passwordstate.Upgrade7580.BuildUpdate_ApplyWebConfigChanges()
 
-            Session.Abandon()
-
         End If
     End Sub
 

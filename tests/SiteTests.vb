@@ -14,6 +14,8 @@ Public Class SiteTests
             ' A Secret1 left in web.config is replaced; the absent Secret2 is added.
             Dim webConfig As String = Path.Combine(site.Folder, "site", "web.config")
             File.WriteAllText(webConfig, File.ReadAllText(webConfig).Replace("<appSettings />", "<appSettings><add key=""Secret1"" value=""stale"" /></appSettings>"))
+            ' What the session holds before the load stays in it.
+            site.Post("zippassword.aspx", Site.Text(site.Get("zippassword.aspx")), "ZipPasswordTextBox", "given before", "OKButton", "OK")
 
             Dim response = site.Get(Page)
             Dim html As String = Site.Text(response)
@@ -30,6 +32,9 @@ Public Class SiteTests
 
             ' Saving web.config restarts the site; the page's encrypted view state still posts back.
             Assert.Equal(HttpStatusCode.OK, site.Post(Page, html, "__EVENTTARGET", "").StatusCode)
+            Using archive = ZipFile.Read(site.Post(Page, html, "__EVENTTARGET", "ExportButton2").Content.ReadAsStream())
+                archive(0).ExtractWithPassword(New MemoryStream(), "given before")
+            End Using
         End Using
     End Sub
 
