@@ -82,22 +82,15 @@ Namespace ASP
             Dim head As New Global.System.Web.UI.HtmlControls.HtmlHead("head")
             Me.Head1 = head
             head.ID = "Head1"
-            Dim iconLink As Global.System.Web.UI.HtmlControls.HtmlLink = Me.__BuildControl__control2()
-            Dim styleLink As Global.System.Web.UI.HtmlControls.HtmlLink
-            Dim title As Global.System.Web.UI.HtmlControls.HtmlTitle
-            Dim headLiteral As Global.System.Web.UI.WebControls.Literal
             Dim parser As Global.System.Web.UI.IParserAccessor = CType(head, Global.System.Web.UI.IParserAccessor)
-            parser.AddParsedSubObject(iconLink)
-            styleLink = Me.__BuildControl__control3()
-            parser.AddParsedSubObject(styleLink)
+            parser.AddParsedSubObject(Me.__BuildControl__control2())
+            parser.AddParsedSubObject(Me.__BuildControl__control3())
             ' Literal markup is emitted as written, so these root-relative script paths only
             ' resolve when the application sits at the site root. Scripts run in document order,
             ' so jQuery loads ahead of the library file.
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf & "<script type=""text/javascript"" src=""/App_JScript/jquery-1.9.1.min.js""></script>" & vbCrLf & "<script type=""text/javascript"" src=""/App_JScript/cs_library-8000.min.js""></script>" & vbCrLf & "    "))
-            title = Me.__BuildControl__control4()
-            parser.AddParsedSubObject(title)
-            headLiteral = Me.__BuildControllitHead()
-            parser.AddParsedSubObject(headLiteral)
+            parser.AddParsedSubObject(Me.__BuildControl__control4())
+            parser.AddParsedSubObject(Me.__BuildControllitHead())
             ' Literal page markup is cut from the shared string resource by offset and length. The
             ' four calls use contiguous ranges: 0+2265=2265, 2265+439=2704, 2704+604=3308 and
             ' 3308+1457=4765. Changing one length means shifting every later offset.
@@ -244,46 +237,28 @@ Namespace ASP
             Dim form As New Global.System.Web.UI.HtmlControls.HtmlForm()
             Me.form1 = form
             form.ID = "form1"
-            Dim scriptManager As Global.Telerik.Web.UI.RadScriptManager
-            Dim windowManager As Global.Telerik.Web.UI.RadWindowManager
-            Dim ajaxManager As Global.Telerik.Web.UI.RadAjaxManager
-            Dim logo As Global.System.Web.UI.HtmlControls.HtmlImage
-            Dim image As Global.System.Web.UI.WebControls.Image
-            Dim exportKeys As Global.System.Web.UI.WebControls.LinkButton
-            Dim start As Global.System.Web.UI.WebControls.LinkButton
-            Dim export As Global.System.Web.UI.WebControls.LinkButton
-            Dim export2 As Global.System.Web.UI.WebControls.LinkButton
             ' Children are added in document order. The literal fragments between the controls
             ' carry the surrounding markup, including the closing div tags after StartButton.
             Dim parser As Global.System.Web.UI.IParserAccessor = CType(form, Global.System.Web.UI.IParserAccessor)
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf & "    "))
-            scriptManager = Me.__BuildControlRadScriptManager1()
-            parser.AddParsedSubObject(scriptManager)
+            parser.AddParsedSubObject(Me.__BuildControlRadScriptManager1())
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf & "     "))
-            windowManager = Me.__BuildControlPopupWindow()
-            parser.AddParsedSubObject(windowManager)
+            parser.AddParsedSubObject(Me.__BuildControlPopupWindow())
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf & "        "))
-            ajaxManager = Me.__BuildControlRadAjaxManager1()
-            parser.AddParsedSubObject(ajaxManager)
+            parser.AddParsedSubObject(Me.__BuildControlRadAjaxManager1())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2265, 439, True))
-            logo = Me.__BuildControlPasswordstateLogo()
-            parser.AddParsedSubObject(logo)
+            parser.AddParsedSubObject(Me.__BuildControlPasswordstateLogo())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2704, 604, True))
-            image = Me.__BuildControlImage1()
-            parser.AddParsedSubObject(image)
+            parser.AddParsedSubObject(Me.__BuildControlImage1())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(3308, 1457, True))
-            exportKeys = Me.__BuildControlExportKeysButton()
-            parser.AddParsedSubObject(exportKeys)
+            parser.AddParsedSubObject(Me.__BuildControlExportKeysButton())
             ' A non-breaking space separates the two visible link buttons.
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl("&nbsp;" & vbCrLf & "                    "))
-            start = Me.__BuildControlStartButton()
-            parser.AddParsedSubObject(start)
+            parser.AddParsedSubObject(Me.__BuildControlStartButton())
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf & "                " & vbCrLf & "                </div>" & vbCrLf & "            </div>" & vbCrLf & "        </div>" & vbCrLf & "    </div>" & vbCrLf & "    "))
-            export = Me.__BuildControlExportButton()
-            parser.AddParsedSubObject(export)
+            parser.AddParsedSubObject(Me.__BuildControlExportButton())
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf & "    "))
-            export2 = Me.__BuildControlExportButton2()
-            parser.AddParsedSubObject(export2)
+            parser.AddParsedSubObject(Me.__BuildControlExportButton2())
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf))
             Return form
         End Function
@@ -294,15 +269,11 @@ Namespace ASP
             ' stored passwords. This is set before any control is added.
             __ctrl.ViewStateEncryptionMode = Global.System.Web.UI.ViewStateEncryptionMode.Always
             Me.InitializeCulture()
-            Dim head As Global.System.Web.UI.HtmlControls.HtmlHead
-            Dim form As Global.System.Web.UI.HtmlControls.HtmlForm
             Dim parser As Global.System.Web.UI.IParserAccessor = CType(__ctrl, Global.System.Web.UI.IParserAccessor)
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html>" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf))
-            head = Me.__BuildControlHead1()
-            parser.AddParsedSubObject(head)
+            parser.AddParsedSubObject(Me.__BuildControlHead1())
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl(vbCrLf & "<body class=""PageBackground"">" & vbCrLf))
-            form = Me.__BuildControlform1()
-            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(Me.__BuildControlform1())
             parser.AddParsedSubObject(New Global.System.Web.UI.LiteralControl("            " & vbCrLf & "</body>" & vbCrLf & "</html>"))
         End Sub
 
