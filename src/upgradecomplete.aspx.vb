@@ -127,8 +127,8 @@ Public Class upgrades_reencrypt7580_upgradecomplete
 
         Dim appSettings As System.Configuration.AppSettingsSection = TryCast(config.GetSection("appSettings"), System.Configuration.AppSettingsSection)
 
-        HttpContext.Current.Session("Secret1") = appSettings.Settings("Secret1").Value.ToString()
-        HttpContext.Current.Session("Secret2") = appSettings.Settings("Secret2").Value.ToString()
+        HttpContext.Current.Session("Secret1") = appSettings.Settings("Secret1").Value
+        HttpContext.Current.Session("Secret2") = appSettings.Settings("Secret2").Value
 
     End Sub
 End Class
